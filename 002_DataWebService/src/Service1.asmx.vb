@@ -6,6 +6,7 @@ Imports System.Data.OleDb
 ''' <summary>
 ''' Exposes one web method that reads a whole table through OLE DB and returns it as a DataSet.
 ''' </summary>
+<WebService(Namespace:="http://tempuri.org/DataWebService/Service1")>
 Public Class Service1
     Inherits System.Web.Services.WebService
 
