@@ -44,7 +44,7 @@ Public Class OfficeCodeBehind
         Return found
     End Function
     
-    Private Sub ThisWorkbook_Open()
+    Private Sub ThisWorkbook_Open() Handles ThisWorkbook.Open
         LoadData()
     End Sub
 
@@ -68,7 +68,7 @@ Public Class OfficeCodeBehind
         Me.ThisApplication.Workbooks.OpenXML("Customers.xml", , Microsoft.Office.Interop.Excel.XlXmlLoadOption.xlXmlLoadImportToList)
     End Sub
     
-    Private Sub ThisWorkbook_BeforeClose(ByRef Cancel As Boolean)
+    Private Sub ThisWorkbook_BeforeClose(ByRef Cancel As Boolean) Handles ThisWorkbook.BeforeClose
         
     End Sub
 End Class

@@ -18,7 +18,7 @@ Namespace wsGetCustomer
             MyBase.New
             ' Every new instance targets this fixed endpoint, so a caller that needs another
             ' server must set Url after construction.
-            Me.Url = "http://localhost/DataWebService/DataSet.asmx"
+            Me.Url = "http://localhost/DataWebService/Service1.asmx"
         End Sub
         
         <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/DataWebService/Service1/GetCustomers", RequestNamespace:="http://tempuri.org/DataWebService/Service1", ResponseNamespace:="http://tempuri.org/DataWebService/Service1", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
