@@ -80,7 +80,7 @@ Public Class OfficeCodeBehind
 #Region " General Document Members "
 
     ''' <summary>Executes whenever a new document is created.</summary>
-    Private Sub ThisDocument_New()
+    Private Sub ThisDocument_New() Handles ThisDocument.New
         Dim connString As String = "Provider=Microsoft.Jet.OLEDB.4.0;User ID=Admin;" & _
             "Data Source=C:\FieldContent\DEVT1-75\Demos\Demo Files\Demo 2\Pubs.mdb;"
         Dim authorId As String = InputBox("Please enter Author ID")
@@ -161,12 +161,12 @@ Public Class OfficeCodeBehind
     End Sub
 
     ''' <summary>Executes whenever a document is opened.</summary>
-    Private Sub ThisDocument_Open()
+    Private Sub ThisDocument_Open() Handles ThisDocument.Open
     End Sub
 
 
     ''' <summary>Executes whenever a document is being closed.</summary>
-    Private Sub ThisDocument_Close()
+    Private Sub ThisDocument_Close() Handles ThisDocument.Close
 
     End Sub
 

@@ -1,0 +1,11 @@
+CREATE TABLE authors (au_id TEXT PRIMARY KEY, au_lname TEXT, au_fname TEXT, address TEXT, city TEXT, state TEXT, zip TEXT);
+CREATE TABLE titles (title_id TEXT PRIMARY KEY, title TEXT, type TEXT, pubdate TEXT, notes TEXT);
+CREATE TABLE titleauthor (au_id TEXT, title_id TEXT);
+INSERT INTO authors VALUES ('172-32-1176', 'White', 'Johnson', '10932 Bigge Rd.', 'Menlo Park', 'CA', '94025');
+INSERT INTO authors VALUES ('213-46-8915', 'Green', 'Marjorie', '309 63rd St. #411', 'Oakland', 'CA', '94618');
+INSERT INTO titles VALUES ('BU1032', 'The Busy Executive''s Database Guide', 'business', '1991-06-12', 'An overview of available database systems.');
+INSERT INTO titles VALUES ('BU2075', 'You Can Combat Computer Stress!', 'business', '1991-06-30', NULL);
+INSERT INTO titles VALUES ('PS3333', 'Prolonged Data Deprivation', 'psychology', '1991-06-12', 'What happens when data runs out.');
+INSERT INTO titleauthor VALUES ('213-46-8915', 'BU1032');
+INSERT INTO titleauthor VALUES ('213-46-8915', 'BU2075');
+INSERT INTO titleauthor VALUES ('172-32-1176', 'PS3333');
