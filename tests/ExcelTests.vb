@@ -5,7 +5,7 @@ Public Class ExcelTests
     <Fact> Public Sub OpeningImportsTheServicesCustomersIntoANewWorkbook()
         Dim output As New StringWriter()
         Console.SetOut(output)
-        Environment.CurrentDirectory = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../001_ExcelwithVSTO/src/bin")
+        Environment.CurrentDirectory = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../001_ExcelwithVSTO/src/bin")
         File.Delete("Customers.xml")
         Host.Main({"ExcelwithVSTO.dll"})
         Dim saved As New DataSet()
