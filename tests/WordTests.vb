@@ -3,6 +3,20 @@ Imports Microsoft.Office.Interop.Word
 ''' <summary>Runs under an X display (xvfb-run), which the InputBox needs.</summary>
 Public Class WordTests
     <Fact> Public Sub NewDocumentReportsTheAuthorAndTitles()
+        Assert.Equal(String.Join(Environment.NewLine, "AuthorName: Marjorie Green", "Address: 309 63rd St. #411",
+            "Address2: Oakland, CA. 94618", "AuthorTitle: Marjorie Green's",
+            "The Busy Executive's Database Guide" & vbTab & "business" & vbTab & "1991-06-12" & vbCrLf &
+            "An overview of available database systems." & vbCrLf & vbCrLf &
+            "You Can Combat Computer Stress!" & vbTab & "business" & vbTab & "1991-06-30" & vbCrLf & vbCrLf & vbCrLf, ""),
+            NewDocument("213-46-8915"))
+    End Sub
+
+    <Fact> Public Sub NewDocumentWithAnUnknownAuthorIsLeftEmpty()
+        Assert.Equal(String.Join(Environment.NewLine, "AuthorName: ", "Address: ", "Address2: ", "AuthorTitle: ", "", ""),
+            NewDocument("999-99-9999"))
+    End Sub
+
+    Private Shared Function NewDocument(ByVal authorId As String) As String
         Dim output As New IO.StringWriter()
         Console.SetOut(output)
         ' Answers the InputBox as a person would: types the author ID and presses OK.
@@ -13,19 +27,14 @@ Public Class WordTests
                     Threading.Thread.Sleep(100)
                 Loop
                 forms(0).Invoke(Sub()
-                                    forms(0).Controls.OfType(Of Windows.Forms.TextBox)().First().Text = "213-46-8915"
+                                    forms(0).Controls.OfType(Of Windows.Forms.TextBox)().First().Text = authorId
                                     CType(forms(0).AcceptButton, Windows.Forms.Button).PerformClick()
                                 End Sub)
             End Sub) With {.IsBackground = True}
         answer.Start()
         Host.Main({IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../003_Demo2/src/bin/Demo2.dll"), "AuthorName", "Address", "Address2", "AuthorTitle"})
-        Assert.Equal(String.Join(Environment.NewLine, "AuthorName: Marjorie Green", "Address: 309 63rd St. #411",
-            "Address2: Oakland, CA. 94618", "AuthorTitle: Marjorie Green's",
-            "The Busy Executive's Database Guide" & vbTab & "business" & vbTab & "1991-06-12" & vbCrLf &
-            "An overview of available database systems." & vbCrLf & vbCrLf &
-            "You Can Combat Computer Stress!" & vbTab & "business" & vbTab & "1991-06-30" & vbCrLf & vbCrLf & vbCrLf, ""),
-            output.ToString())
-    End Sub
+        Return output.ToString()
+    End Function
 
     <Fact> Public Sub StartupTakesTheDocumentOutOfFormsDesign()
         Dim document As New Document With {.FormsDesign = True, .Path = "/tmp"}

@@ -103,13 +103,17 @@ Public Class OfficeCodeBehind
 
         ' Data Collection
         connection.Open()
-        adapter.Fill(source, "Author")
-        adapter2.Fill(source, "Titles")
-        connection.Close()
+        Try
+            adapter.Fill(source, "Author")
+            adapter2.Fill(source, "Titles")
+        Finally
+            connection.Close()
+        End Try
 
         tblAuthor = source.Tables("Author")
         tblTitle = source.Tables("Titles")
-        ' The author query must return at least one row, since only row zero is read.
+        ' An unknown author ID, or a cancelled prompt, returns no row: the document is left as it is.
+        If tblAuthor.Rows.Count = 0 Then Exit Sub
         authorRow = tblAuthor.Rows(0) 'Only one Author with a given ID
 
         ' Fill in Bookmarks
