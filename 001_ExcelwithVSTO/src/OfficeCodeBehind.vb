@@ -57,13 +57,16 @@ Public Class OfficeCodeBehind
         ' save snapshot to xml
         Dim stream As New FileStream("Customers.xml", FileMode.Create)
         Dim writer As New XmlTextWriter(stream, Encoding.UTF8)
-        Dim document As XmlDataDocument = New XmlDataDocument(ds)
-        Dim xslt As XslTransform = New XslTransform()
-        xslt.Load("../Transform.xslt")
-        xslt.Transform(document, Nothing, writer, Nothing)
-        ' Closing the writer flushes and closes the file before OpenXML reads it; without this the
-        ' file would be incomplete.
-        writer.Close()
+        Try
+            Dim document As XmlDataDocument = New XmlDataDocument(ds)
+            Dim xslt As XslTransform = New XslTransform()
+            xslt.Load("../Transform.xslt")
+            xslt.Transform(document, Nothing, writer, Nothing)
+        Finally
+            ' Closing the writer flushes and closes the file before OpenXML reads it, and releases
+            ' it when the transform fails.
+            writer.Close()
+        End Try
         ' Opens the transformed file in a new workbook and imports its contents into an XML list.
         Me.ThisApplication.Workbooks.OpenXML("Customers.xml", , Microsoft.Office.Interop.Excel.XlXmlLoadOption.xlXmlLoadImportToList)
     End Sub
