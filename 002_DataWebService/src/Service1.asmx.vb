@@ -62,7 +62,7 @@ Public Class Service1
     ''' The Jet provider opens the Access file at this fixed local path, so every call fails unless
     ''' that file exists there on the server.
     ''' </summary>
-    Private Shared sConnection As Object = "Provider=Microsoft.Jet.Oledb.4.0;User ID=Admin;Data Source=" & _
+    Private Shared sConnection As String = "Provider=Microsoft.Jet.Oledb.4.0;User ID=Admin;Data Source=" & _
         "C:\FieldContent\DEVT1-75\Demos\Demo Files\Demo 3\Northwind.mdb;"
 
     ''' <summary>
@@ -89,8 +89,7 @@ Public Class Service1
     <WebMethod()> Public Function GetCustomers() As DataSet
         Dim dsCustomers As DataSet
 
-        ' CStr turns the shared Object back into the string the adapter needs.
-        dsCustomers = RunSQLWithDataSet("SELECT * FROM Customers", CStr(sConnection))
+        dsCustomers = RunSQLWithDataSet("SELECT * FROM Customers", sConnection)
         Return dsCustomers
 
     End Function
