@@ -118,13 +118,13 @@ Public Class OfficeCodeBehind
 
         ' Fill in Bookmarks
         Dim bookmark As Microsoft.Office.Interop.Word.Bookmark
-        Dim Title As String
+        Dim bookmarkName As String
 
         ' Only bookmarks with the four exact names below are filled. Setting Range.Text replaces
         ' whatever the bookmark spanned.
         For Each bookmark In ThisDocument.Bookmarks
-            Title = bookmark.Name
-            Select Case Title
+            bookmarkName = bookmark.Name
+            Select Case bookmarkName
                 Case "AuthorName"
                     bookmark.Range.Text = authorRow.Item("au_fname").ToString() & " " & _
                         authorRow.Item("au_lname").ToString()
