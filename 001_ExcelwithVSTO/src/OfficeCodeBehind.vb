@@ -7,7 +7,6 @@ Imports System.Xml.Xsl
 ''' workbook opens, and looks up embedded controls by name.
 ''' </summary>
 Public Class OfficeCodeBehind
-    Inherits System.Object
 
     Friend WithEvents ThisWorkbook As Microsoft.Office.Interop.Excel.Workbook
     Friend WithEvents ThisApplication As Microsoft.Office.Interop.Excel.Application
